@@ -186,15 +186,6 @@ Namespace CalreVo.Controls
             End Set
         End Property
 
-        ''' <summary>With Autoscaling, the box scales with the form.</summary>
-        Protected Overrides Sub ScaleControl(factor As SizeF, specified As BoundsSpecified)
-            If _Autoscaling Then
-                _BoxLeft = CInt(_BoxLeft * factor.Width)
-                _BoxWidth = CInt(_BoxWidth * factor.Width)
-            End If
-            MyBase.ScaleControl(factor, specified)
-        End Sub
-
         Protected Overrides Sub OnLayout(e As LayoutEventArgs)
             MyBase.OnLayout(e)
             Dim l_Hauteur As Integer = Height
