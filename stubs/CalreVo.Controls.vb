@@ -12,13 +12,39 @@ Namespace CalreVo.Controls
     End Enum
 
     ''' <summary>
+    ''' What both boxes share: a label at their left.
+    ''' </summary>
+    Public MustInherit Class VSLabelBox
+        Inherits UserControl
+
+        Protected ReadOnly _Label As New Label With {.AutoSize = True, .Location = New Point(0, 3)}
+
+        Public Property LabelText As String
+            Get
+                Return _Label.Text
+            End Get
+            Set(value As String)
+                _Label.Text = value
+            End Set
+        End Property
+
+        Public Property LabelFont As Font
+            Get
+                Return _Label.Font
+            End Get
+            Set(value As Font)
+                _Label.Font = value
+            End Set
+        End Property
+    End Class
+
+    ''' <summary>
     ''' A label, then a text box between a left and a right button. With Autoscaling the box sits
     ''' at the right edge, else at BoxLeft. A Number box takes digits and a minus sign only.
     ''' </summary>
     Public Class VSTextBox
-        Inherits UserControl
+        Inherits VSLabelBox
 
-        Private ReadOnly _Label As New Label With {.AutoSize = True}
         Private ReadOnly _TextBox As New TextBox
         Private ReadOnly _LButton As New Button With {.Visible = False}
         Private ReadOnly _RButton As New Button With {.Visible = False}
@@ -103,24 +129,6 @@ Namespace CalreVo.Controls
             End Set
         End Property
 
-        Public Property LabelText As String
-            Get
-                Return _Label.Text
-            End Get
-            Set(value As String)
-                _Label.Text = value
-            End Set
-        End Property
-
-        Public Property LabelFont As Font
-            Get
-                Return _Label.Font
-            End Get
-            Set(value As Font)
-                _Label.Font = value
-            End Set
-        End Property
-
         Public Property LabelUnderLine As Boolean
             Get
                 Return _Label.Font.Underline
@@ -191,7 +199,6 @@ Namespace CalreVo.Controls
             Dim l_Hauteur As Integer = Height
             Dim l_Gauche As Integer = If(_Autoscaling, Width - _BoxWidth, _BoxLeft)
             Dim l_Largeur As Integer = _BoxWidth
-            _Label.Location = New Point(0, 3)
             _LButton.Bounds = New Rectangle(l_Gauche - l_Hauteur, 0, l_Hauteur, l_Hauteur)
             If _RButton.Visible Then l_Largeur -= l_Hauteur
             _TextBox.Bounds = New Rectangle(l_Gauche, 0, l_Largeur, l_Hauteur)
@@ -209,9 +216,8 @@ Namespace CalreVo.Controls
     ''' A label and a time picker (HH:mm). Creneau is the length of a time slot, in minutes.
     ''' </summary>
     Public Class VSDateTimeBox
-        Inherits UserControl
+        Inherits VSLabelBox
 
-        Private ReadOnly _Label As New Label With {.AutoSize = True, .Location = New Point(0, 3)}
         Private ReadOnly _Picker As New DateTimePicker With {.Format = DateTimePickerFormat.Custom, .CustomFormat = "HH:mm", .Width = 80}
 
         Public Sub New()
@@ -242,24 +248,6 @@ Namespace CalreVo.Controls
             End Get
             Set(value As Boolean)
                 _Picker.ShowUpDown = value
-            End Set
-        End Property
-
-        Public Property LabelText As String
-            Get
-                Return _Label.Text
-            End Get
-            Set(value As String)
-                _Label.Text = value
-            End Set
-        End Property
-
-        Public Property LabelFont As Font
-            Get
-                Return _Label.Font
-            End Get
-            Set(value As Font)
-                _Label.Font = value
             End Set
         End Property
 

@@ -27,14 +27,14 @@ Public Class PluginTests
     End Sub
 
     <Theory>
-    <InlineData("", "Le répertoire n'est pas renseigné.  Veuillez choisir un chemin valide.")>
-    <InlineData("/nulle/part", "Ce répertoire n'existe pas.  Veuillez choisir un chemin valide.")>
-    <InlineData(Nothing, "Veuillez renseigner le nom du fichier")>
-    <InlineData(Nothing, "Le nom du fichier contient des caractères non autorisés")>
-    Public Sub Activation_says_why_the_settings_fail(p_Repertoire As String, p_Message As String)
-        Dim l_Nom As String = If(p_Message.Contains("non autorisés"), "a/b", If(p_Message.Contains("renseigner"), " ", "export"))
+    <InlineData("", "export", "Le répertoire n'est pas renseigné.  Veuillez choisir un chemin valide.")>
+    <InlineData("/nulle/part", "export", "Ce répertoire n'existe pas.  Veuillez choisir un chemin valide.")>
+    <InlineData(Nothing, " ", "Veuillez renseigner le nom du fichier")>
+    <InlineData(Nothing, "a/b", "Le nom du fichier contient des caractères non autorisés")>
+    Public Sub Activation_says_why_the_settings_fail(p_Repertoire As String, p_Nom As String, p_Message As String)
+        ' Nothing stands for a new folder, which can be written.
         Dim oPlugin As New claPlugin_Dranozo02
-        oPlugin.Initialiser(Configuration(If(p_Repertoire, Nouveau_Repertoire()), l_Nom))
+        oPlugin.Initialiser(Configuration(If(p_Repertoire, Nouveau_Repertoire()), p_Nom))
         Assert.Equal(p_Message, oPlugin.Message)
     End Sub
 
