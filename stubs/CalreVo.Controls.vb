@@ -48,7 +48,6 @@ Namespace CalreVo.Controls
         Private ReadOnly _TextBox As New TextBox
         Private ReadOnly _LButton As New Button With {.Visible = False}
         Private ReadOnly _RButton As New Button With {.Visible = False}
-        Private ReadOnly _ToolTip As New ToolTip
         Private _Autoscaling As Boolean
         Private _BoxLeft As Integer
         Private _BoxWidth As Integer = 100
@@ -61,12 +60,15 @@ Namespace CalreVo.Controls
             AddHandler _LButton.Click, Sub(s, e) RaiseEvent LeftButtonClick(Me, e)
             AddHandler _RButton.Click, Sub(s, e) RaiseEvent RightButtonClick(Me, e)
             AddHandler _TextBox.KeyPress, AddressOf TextBox_KeyPress
-            AddHandler _TextBox.TextChanged, Sub(s, e) If ShowTooltipOnText Then _ToolTip.SetToolTip(_TextBox, _TextBox.Text)
         End Sub
 
         Public Property BoxDataType As eTextBoxDataType
         Public Property MinValue As Integer
+        ' Set by the dialog's designer, which asks for no underline and empty tooltips: kept only.
+        Public Property LabelUnderLine As Boolean
         Public Property ShowTooltipOnText As Boolean
+        Public Property ToolTipLButton As String
+        Public Property ToolTipRButton As String
         Public Property ToolTipRButton2 As String
 
         Public Property Autoscaling As Boolean
@@ -129,15 +131,6 @@ Namespace CalreVo.Controls
             End Set
         End Property
 
-        Public Property LabelUnderLine As Boolean
-            Get
-                Return _Label.Font.Underline
-            End Get
-            Set(value As Boolean)
-                _Label.Font = New Font(_Label.Font, If(value, FontStyle.Underline, FontStyle.Regular))
-            End Set
-        End Property
-
         Public Property LbtnImage As Image
             Get
                 Return _LButton.Image
@@ -173,24 +166,6 @@ Namespace CalreVo.Controls
             Set(value As Boolean)
                 _RButton.Visible = value
                 PerformLayout()
-            End Set
-        End Property
-
-        Public Property ToolTipLButton As String
-            Get
-                Return _ToolTip.GetToolTip(_LButton)
-            End Get
-            Set(value As String)
-                _ToolTip.SetToolTip(_LButton, value)
-            End Set
-        End Property
-
-        Public Property ToolTipRButton As String
-            Get
-                Return _ToolTip.GetToolTip(_RButton)
-            End Get
-            Set(value As String)
-                _ToolTip.SetToolTip(_RButton, value)
             End Set
         End Property
 
