@@ -265,13 +265,15 @@ Implements IDirectPlanningPlugin_V2
         Catch ex As Exception
             'Erreur
             _Statut = eStatutActivationPlugin.eStatutActivationPlugin_Erreur
-            _Message = "[Traitement - Tache #" & CStr(oTache.Identifiant) & "] " & ex.Message
-            _sw.Close()
+            _Message = "[Traitement - Tache #" & If(oTache Is Nothing, "", CStr(oTache.Identifiant)) & "] " & ex.Message
+            If _sw IsNot Nothing Then _sw.Close()
             Exit Sub
         End Try
 
         ' suppression du fichier temporaire et création du fichier final
-        f_Sauvegarde_Fichier()
+        If Not f_Sauvegarde_Fichier() Then
+            Exit Sub
+        End If
         ' Without any written task, no final file is created. After a stop, the temporary file is
         ' deleted instead of renamed.
         If _blnFichier_Ouvert Then
@@ -738,7 +740,9 @@ Implements IDirectPlanningPlugin_V2
             'Sauvegarde dans un fichier temporaire
             _workBook.SaveAs(_FilePathTemp)
         Catch ex As Exception
-            Return True
+            _Statut = eStatutActivationPlugin.eStatutActivationPlugin_Erreur
+            _Message = "[Traitement - SaveAs] " & ex.Message
+            Return False
         End Try
         Return True
     End Function

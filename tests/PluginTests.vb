@@ -117,6 +117,11 @@ Public Class PluginTests
         Assert.Single(Exporter(oPlugin, Tache(1, Ressource("M1", 0, 1440), Demain.AddHours(8), Demain.AddHours(8), Demain.AddHours(9), 60, 60)))
         Assert.Equal("Le fichier d'export a été créé.", oPlugin.Message)
         Assert.Equal({Path.Combine(l_Repertoire, "export.xlsx")}, Directory.GetFiles(l_Repertoire))
+
+        ' When the temporary file can't be saved, the error is reported and the older file stays.
+        Directory.CreateDirectory(Path.Combine(l_Repertoire, "Temp-export.xlsx"))
+        Assert.Single(Exporter(oPlugin, Tache(2, Ressource("M1", 0, 1440), Demain.AddHours(8), Demain.AddHours(8), Demain.AddHours(9), 60, 60)))
+        Assert.StartsWith("[Traitement - SaveAs] ", oPlugin.Message)
     End Sub
 
     ''' <summary>A resource through which the host asks the plug-in to stop during the export.</summary>
