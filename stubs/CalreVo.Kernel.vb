@@ -55,6 +55,7 @@ Namespace CalreVo.Kernel
             End Try
         End Function
     End Class
+
     Public Class ClaFileSystemManager
         ''' <summary>
         ''' A UNC path (\\server\share\... or //server/share/...), or a local folder that exists,
