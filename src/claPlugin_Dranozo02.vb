@@ -471,11 +471,11 @@ Implements IDirectPlanningPlugin_V2
                             ' minutes in the shift, gives 1000 / 500 * 120 = 240.
                             dblQuantite = p_tache.Quantite_Prevue / p_tache.Duree_Passage_Prevue * l_intDureePassageJourPrec
                             If l_tabPassageReglage.ContainsKey(New Tuple(Of Date, String)(dteDate.AddDays(-1).Date, "Nuit")) Then
-                                Dim l_tita As Tuple(Of Double, Integer, Integer) = l_tabPassageReglage(New Tuple(Of Date, String)(dteDate.AddDays(-1).Date, "Nuit"))
+                                Dim l_totaux As Tuple(Of Double, Integer, Integer) = l_tabPassageReglage(New Tuple(Of Date, String)(dteDate.AddDays(-1).Date, "Nuit"))
                                 ' Tuples are immutable, so the entry is replaced by a new tuple
                                 ' holding the summed values.
-                                l_tita = New Tuple(Of Double, Integer, Integer)(l_tita.Item1 + dblQuantite, l_tita.Item2 + l_intDureePassageJourPrec, l_tita.Item3 + l_intDureeReglageJourPrec)
-                                l_tabPassageReglage(New Tuple(Of Date, String)(dteDate.AddDays(-1).Date, "Nuit")) = l_tita
+                                l_totaux = New Tuple(Of Double, Integer, Integer)(l_totaux.Item1 + dblQuantite, l_totaux.Item2 + l_intDureePassageJourPrec, l_totaux.Item3 + l_intDureeReglageJourPrec)
+                                l_tabPassageReglage(New Tuple(Of Date, String)(dteDate.AddDays(-1).Date, "Nuit")) = l_totaux
                             Else
                                 l_tabPassageReglage.Add(New Tuple(Of DateTime, String)(dteDate.AddDays(-1).Date, "Nuit"), New Tuple(Of Double, Integer, Integer)(dblQuantite, l_intDureePassageJourPrec, l_intDureeReglageJourPrec))
                             End If
@@ -491,9 +491,9 @@ Implements IDirectPlanningPlugin_V2
                             If Not l_tabPassageReglage.ContainsKey(New Tuple(Of Date, String)(dteDate.Date, l_strFaction)) Then
                                 l_tabPassageReglage.Add(New Tuple(Of DateTime, String)(dteDate.Date, l_strFaction), New Tuple(Of Double, Integer, Integer)(dblQuantite, l_intDureePassageJour, l_intDureeReglageJour))
                             Else
-                                Dim l_tita As Tuple(Of Double, Integer, Integer) = l_tabPassageReglage(New Tuple(Of Date, String)(dteDate.Date, l_strFaction))
-                                l_tita = New Tuple(Of Double, Integer, Integer)(l_tita.Item1 + dblQuantite, l_tita.Item2 + l_intDureePassageJour, l_tita.Item3 + l_intDureeReglageJour)
-                                l_tabPassageReglage(New Tuple(Of Date, String)(dteDate.Date, l_strFaction)) = l_tita
+                                Dim l_totaux As Tuple(Of Double, Integer, Integer) = l_tabPassageReglage(New Tuple(Of Date, String)(dteDate.Date, l_strFaction))
+                                l_totaux = New Tuple(Of Double, Integer, Integer)(l_totaux.Item1 + dblQuantite, l_totaux.Item2 + l_intDureePassageJour, l_totaux.Item3 + l_intDureeReglageJour)
+                                l_tabPassageReglage(New Tuple(Of Date, String)(dteDate.Date, l_strFaction)) = l_totaux
                             End If
                         End If
                     End If
@@ -506,8 +506,8 @@ Implements IDirectPlanningPlugin_V2
             ' One row is written per registered (date, shift), in the dictionary's key enumeration
             ' order.
             For Each l_datefaction In l_tabPassageReglage.Keys
-                Dim l_titab As Tuple(Of Double, Integer, Integer) = l_tabPassageReglage(l_datefaction)
-                f_Add_Tache(p_tache, l_datefaction, l_titab.Item1, l_titab.Item2, l_titab.Item3)
+                Dim l_totaux As Tuple(Of Double, Integer, Integer) = l_tabPassageReglage(l_datefaction)
+                f_Add_Tache(p_tache, l_datefaction, l_totaux.Item1, l_totaux.Item2, l_totaux.Item3)
             Next
         Catch ex As Exception
             _Message = ex.Message
