@@ -977,26 +977,26 @@ Implements IDirectPlanningPlugin_V2
     End Function
 
     Private Function f_Serialise(p_config As claXMLConfigPlugin_Dranozo02) As String
-        Dim oTocStream As New claXmlStream
+        Dim oClaIOXML As New claXmlStream
         Dim strRet As String
         Try
-            strRet = oTocStream.Serialiser(p_config)
+            strRet = oClaIOXML.Serialiser(p_config)
         Catch ex As Exception
             'problème de sérialisation dû à une présence anormale de caractères invalides probablement
             'On recharge donc un objet de paramétrage par défaut qui ne lancera plus d'erreur
             Dim oDefaut As New claXMLConfigPlugin_Dranozo02
             ' If serialization fails, the XML of a default configuration is returned instead of
             ' the current settings.
-            strRet = oTocStream.Serialiser(oDefaut)
+            strRet = oClaIOXML.Serialiser(oDefaut)
         End Try
         Return strRet
     End Function
 
     Private Function f_Deserialise(p_config As String) As claXMLConfigPlugin_Dranozo02
-        Dim oTocStream As New claXmlStream
+        Dim oClaIOXML As New claXmlStream
         Dim oRet As New claXMLConfigPlugin_Dranozo02
         Try
-            oTocStream.Deserialiser(Me.Configuration, oRet)
+            oClaIOXML.Deserialiser(Me.Configuration, oRet)
         Catch ex As Exception
             'problème de désérialisation dû à une présence anormale de caractères invalides probablement
             'On recharge donc un objet de paramétrage par défaut qui ne lancera plus d'erreur
