@@ -567,9 +567,6 @@ Implements IDirectPlanningPlugin_V2
             'Date de début et de la tache en dehors du jour
             l_DureeHeure = p_intFin - p_intDebut
         End If
-        If l_DureeHeure < 0 Then
-            l_DureeHeure = l_DureeHeure
-        End If
 
         'Retourne la duree
         Return l_DureeHeure
@@ -651,9 +648,6 @@ Implements IDirectPlanningPlugin_V2
             l_duree = f_getDureeJournee(0, 1440, p_HeureDebutFaction, p_HeureFinFaction, l_PlageHoraireJour, l_dureePrec)
         ElseIf (p_dteDebut.Date < p_Date) AndAlso (p_dteFin.Date = p_Date) Then
             l_duree = f_getDureeJournee(0, CInt(p_dteFin.TimeOfDay.TotalMinutes), p_HeureDebutFaction, p_HeureFinFaction, l_PlageHoraireJour, l_dureePrec)
-        End If
-        If l_duree < 0 Then
-            l_duree = l_duree
         End If
         p_dblDureeTotalJourPrec = l_dureePrec
         Return l_duree
